@@ -44,6 +44,7 @@ Partial Public Class Form1
 
         GC.Collect() 'work around compact framework bug
         ' Calling this from Load ends the Application.Run loop started in Main.
+        Me.Menu = Nothing ' Mono sets a form's menu after Load; on a window Exit has closed, that throws
         Application.Exit() 'close the application immediately.  Normally, the user would have to close it.
     End Sub
 
