@@ -44,7 +44,7 @@ Partial Public Class Form1
         group3 = Nothing
         ctd = colorstring.Length
         ' Each pass consumes one pair, at getlocal and getlocal + 1.
-        For getlocal = 0 To ctd Step 2
+        For getlocal = 0 To ctd - 2 Step 2
 
             secnum = CStr(colorstring(getlocal)) + CStr(colorstring(getlocal + 1))
             ' min is not incremented in this branch. Once it reaches 3 it stays there, and the
@@ -337,7 +337,7 @@ Partial Public Class Form1
     ''' The label text is the state here, so changing those strings changes the behaviour. "Click to
     ''' connect" only connects. "Connected" only prompts. Any other text starts a batch copy.
     ''' </summary>
-    Private Sub connected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub connected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblcopysel.Click
         If lblcopysel.Text = "Click to connect" Then
             If connect() = False Then
                 Dim dr As DialogResult = MessageBox.Show("There is no device connected", "No Device", MessageBoxButtons.RetryCancel, MessageBoxIcon.Error)
@@ -400,11 +400,11 @@ Partial Public Class Form1
         pntop.Refresh()
     End Sub
 
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         savesettings()
     End Sub
 
-    Private Sub Form1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
         listpc.Focus()
     End Sub
 
@@ -426,7 +426,7 @@ Partial Public Class Form1
         Application.DoEvents()
     End Sub
 
-    Private Sub Label5_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label5_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
         currenttheme = Nothing
 
         lastfolder = fb1.SelectedPath
@@ -462,11 +462,11 @@ Partial Public Class Form1
         paintmenus()
     End Sub
 
-    Private Sub Label5_MouseEnter1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label5_MouseEnter1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.MouseEnter
         Label5.ForeColor = Color.LimeGreen
     End Sub
 
-    Private Sub Label5_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label5_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.MouseLeave
         ' LimeGreen stays on while the device list is showing, marking the current source.
         If deviceshowing = False Then
             Label5.ForeColor = Color.WhiteSmoke
@@ -500,11 +500,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub lbhome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbhome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbhome.Click
         loadpcthemes(lastfolder)
     End Sub
 
-    Private Sub lbhome_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbhome_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbhome.MouseEnter
         lbhome.ForeColor = Color.LimeGreen
 
     End Sub
@@ -512,7 +512,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' This is the reverse of Label5: lbhome stays green while the folder list is showing.
     ''' </summary>
-    Private Sub lbhome_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbhome_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbhome.MouseLeave
         If deviceshowing = True Then
             lbhome.ForeColor = Color.WhiteSmoke
         Else
@@ -569,11 +569,11 @@ Partial Public Class Form1
         copythemes()
     End Sub
 
-    Private Sub lblcopysel_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblcopysel_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblcopysel.MouseEnter
         lblcopysel.ForeColor = Color.LimeGreen
     End Sub
 
-    Private Sub lblcopysel_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblcopysel_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblcopysel.MouseLeave
         lblcopysel.ForeColor = Color.WhiteSmoke
 
     End Sub
@@ -822,7 +822,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Releases the preview images and deletes the working files left in the startup folder.
     ''' </summary>
-    Private Sub Form1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Form1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If pbtheme.BackgroundImage Is Nothing = False Then
             pbtheme.BackgroundImage.Dispose()
             pbtheme.BackgroundImage = Nothing
@@ -899,7 +899,7 @@ Partial Public Class Form1
     ''' wm5os changes only when this button becomes checked. Unchecking leaves it for the other
     ''' button's handler.
     ''' </summary>
-    Private Sub rbwm5_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbwm5_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbwm5.CheckedChanged
         pntop.Refresh()
         pnbottom.Refresh()
         If rbwm5.Checked = True Then
@@ -907,7 +907,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub rb2003_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb2003_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb2003.CheckedChanged
         pntop.Refresh()
         pnbottom.Refresh()
         If rb2003.Checked = True Then
@@ -919,7 +919,7 @@ Partial Public Class Form1
     ''' wm6 also sets wm5os. Colours are re-read for a selected theme, and a failure there is
     ''' ignored so the repaint still happens.
     ''' </summary>
-    Private Sub wm6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub wm6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wm6.CheckedChanged
         If wm6.Checked Then
             wm5os = True
             If listpc.SelectedItems.Count > 0 Then
@@ -938,7 +938,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub listpc_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs)
+    Private Sub listpc_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles listpc.ItemChecked
         ' Check changes made while themes load do not refresh the folder info item by item.
         If loadingthemes = True Then Exit Sub
         refreshfolderinfo()
@@ -947,7 +947,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Enter acts only in folder mode. Backspace deletes in either mode.
     ''' </summary>
-    Private Sub listpc_KeyPress2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub listpc_KeyPress2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles listpc.KeyPress
         If e.KeyChar = ChrW(13) Then
             If deviceshowing = False Then
                 e.Handled = True

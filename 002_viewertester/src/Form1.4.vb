@@ -35,7 +35,7 @@ Partial Public Class Form1
     ''' F2 only clears and focuses the name box. Any other key runs the same selection logic as the
     ''' mouse handler below, so the two must be changed together.
     ''' </summary>
-    Private Sub listpc_KeyUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub listpc_KeyUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listpc.KeyUp
         If e.KeyCode = Keys.F2 Then
             customname.Text = ""
             customname.Focus()
@@ -69,7 +69,7 @@ Partial Public Class Form1
             refreshfolderinfo()
         End If
     End Sub
-    Private Sub listpc_MouseUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub listpc_MouseUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listpc.MouseUp
         pnsucess.Visible = False
         Try
             If listpc.SelectedItems(0).Text = currenttheme Then
@@ -95,7 +95,7 @@ Partial Public Class Form1
         End Try
         refreshfolderinfo()
     End Sub
-    Private Sub listpc_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub listpc_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles listpc.SelectedIndexChanged
         If loadingthemes = True Then
             Exit Sub
         Else
@@ -172,7 +172,7 @@ Partial Public Class Form1
     Private Sub DeleteThemeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteThemeToolStripMenuItem.Click
         deletethemes()
     End Sub
-    Private Sub Label6_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Label6_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label6.VisibleChanged
         If Label6.Visible = False Then
             copyto.Visible = False
             Label5.ForeColor = Color.LimeGreen
