@@ -325,6 +325,7 @@ Partial Class Form1
         Me.pndevinfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.lbinfo, Me.Button2})
         For Each box As System.Windows.Forms.Panel In New System.Windows.Forms.Panel() {Me.pnabout, Me.pndevinfo}
             box.BackColor = System.Drawing.Color.WhiteSmoke
+            box.ForeColor = System.Drawing.Color.Black
             box.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
             box.Location = New System.Drawing.Point(150, 80)
             box.Size = New System.Drawing.Size(480, 355)

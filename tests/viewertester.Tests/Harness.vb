@@ -113,6 +113,7 @@ Friend Class Harness
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing AndAlso Not Form.IsDisposed Then Form.Dispose()
+        DeleteSetting("viewer_tester")
         Directory.Delete(Root, True)
     End Sub
 
