@@ -292,16 +292,16 @@ Partial Class Form1
             Next
             options.Size = New System.Drawing.Size(140, 72)
         Next
-        screenshape.Location = New System.Drawing.Point(690, 60)
-        look.Location = New System.Drawing.Point(690, 140)
+        screenshape.Location = New System.Drawing.Point(770, 60)
+        look.Location = New System.Drawing.Point(770, 140)
         '
         'download, site, progress
         '
         Me.btndl.Image = New System.Drawing.Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("viewer_tester.download.jpg"))
-        Me.btndl.Location = New System.Drawing.Point(690, 230)
+        Me.btndl.Location = New System.Drawing.Point(770, 230)
         Me.btndl.Size = New System.Drawing.Size(100, 40)
         Me.llsite.Text = "Visit the web site"
-        Me.llsite.Location = New System.Drawing.Point(690, 280)
+        Me.llsite.Location = New System.Drawing.Point(770, 280)
         Me.llsite.AutoSize = True
         Me.prbar.Location = New System.Drawing.Point(430, 390)
         Me.prbar.Size = New System.Drawing.Size(184, 20)
@@ -336,7 +336,7 @@ Partial Class Form1
         '
         Me.BackColor = System.Drawing.Color.FromArgb(48, 48, 48)
         Me.ForeColor = System.Drawing.Color.WhiteSmoke
-        Me.ClientSize = New System.Drawing.Size(840, 580)
+        Me.ClientSize = New System.Drawing.Size(920, 580)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnabout, Me.pndevinfo, Me.listpc, Me.Label5, Me.lbhome, Me.lblcopysel, Me.lbexit, Me.Selectall, Me.deselect, Me.deleteselected, Me.Label6, Me.copyto, Me.customname, Me.rename, Me.chset, Me.pnsucess, Me.pbtheme, screenshape, look, Me.btndl, Me.llsite, Me.prbar, Me.btncancel, Me.sb, Me.MenuStrip1})
         Me.MainMenuStrip = Me.MenuStrip1
         Me.Text = "Theme Viewer"
