@@ -238,6 +238,15 @@ Partial Public Class Form1
         Return True
     End Function
 
+    ''' <summary>
+    ''' Connects as connect does, and tells the user when no device is there.
+    ''' </summary>
+    Function deviceconnected() As Boolean
+        If connect() Then Return True
+        MsgBox("There is no device connected", MsgBoxStyle.Exclamation, "No Device")
+        Return False
+    End Function
+
     Sub info()
         lbinfo.Text = myrapi.DeviceDetails()
     End Sub
@@ -254,10 +263,7 @@ Partial Public Class Form1
     End Sub
 
     Sub loaddevicethemes()
-        If Not connect() Then
-            MsgBox("There is no device connected", MsgBoxStyle.Exclamation, "No Device")
-            Exit Sub
-        End If
+        If Not deviceconnected() Then Exit Sub
         loadingthemes = True
         deviceshowing = True
         listpc.Items.Clear()
@@ -287,10 +293,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub renametheme()
         If listpc.SelectedItems.Count = 0 Then Exit Sub
-        If Not connect() Then
-            MsgBox("There is no device connected", MsgBoxStyle.Exclamation, "No Device")
-            Exit Sub
-        End If
+        If Not deviceconnected() Then Exit Sub
         If copyto.Items.Count = 0 Then findstorage()
         Dim name As String = customname.Text.Trim()
         If name = "" Then name = listpc.SelectedItems(0).Text
@@ -309,10 +312,7 @@ Partial Public Class Form1
     ''' Copies every checked PC theme to the storage chosen in copyto; btncancel stops it.
     ''' </summary>
     Sub copythemes()
-        If Not connect() Then
-            MsgBox("There is no device connected", MsgBoxStyle.Exclamation, "No Device")
-            Exit Sub
-        End If
+        If Not deviceconnected() Then Exit Sub
         If copyto.Items.Count = 0 Then findstorage()
         prbar.Maximum = listpc.CheckedItems.Count
         prbar.Value = 0
