@@ -762,6 +762,7 @@ Partial Public Class Form1
         ' throws.
         Dim sr As New System.IO.StreamReader(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("viewer_tester.about.txt"))
         rtabout.Text = sr.ReadToEnd
+        sr.Close()
         pnabout.Visible = True
         pnabout.BringToFront()
     End Sub
@@ -810,12 +811,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btndl_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btndl.MouseEnter
-        ' Both resource names must match embedded images. Each hover builds a new Bitmap.
+        ' Both resource names must match embedded images. Each hover builds a new Bitmap and
+        ' disposes the one it replaces.
+        btndl.Image.Dispose()
         btndl.Image = New Bitmap(Assembly.GetExecutingAssembly.GetManifestResourceStream("viewer_tester.downloadh.jpg"))
     End Sub
 
 
     Private Sub btndl_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btndl.MouseLeave
+        btndl.Image.Dispose()
         btndl.Image = New Bitmap(Assembly.GetExecutingAssembly.GetManifestResourceStream("viewer_tester.download.jpg"))
     End Sub
 

@@ -167,6 +167,7 @@ Partial Public Class Form1
             End If
         Catch ex As Exception
             Cursor.Current = Cursors.Default
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub DeleteThemeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteThemeToolStripMenuItem.Click
@@ -216,8 +217,9 @@ Partial Public Class Form1
             Exit Sub
         End If
         ' The selected index is kept so the item now at that position can be selected after the
-        ' delete.
-        Dim i As Integer = listpc.SelectedItems(0).Index
+        ' delete; with nothing selected it is -1, and nothing is selected after it either.
+        Dim i As Integer = -1
+        If listpc.SelectedItems.Count > 0 Then i = listpc.SelectedItems(0).Index
         If listpc.CheckedItems.Count > 0 Then
             Dim rez As DialogResult
             If deviceshowing Then
@@ -290,7 +292,7 @@ Partial Public Class Form1
     Private Sub btncancel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles btncancel.VisibleChanged
         If btncancel.Visible Then
             If rbl.Checked Then
-                prbar.Width = pntop.Width - 55 - btncancel.Width
+                prbar.Width = pntop.Width - 30 - btncancel.Width
             Else
                 prbar.Width = pntop.Width - 56 - btncancel.Width
             End If
@@ -351,6 +353,7 @@ Partial Public Class Form1
         ' this name, the stream is Nothing and the StreamReader constructor throws.
         Dim objStreamReader As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("viewer_tester.about.txt"))
         rtabout.Text = objStreamReader.ReadToEnd()
+        objStreamReader.Close()
         pnabout.Visible = True
         pnabout.BringToFront()
     End Sub

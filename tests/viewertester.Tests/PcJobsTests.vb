@@ -146,6 +146,13 @@ Public Class PcJobsTests
             Assert.False(File.Exists(checkedtheme))
             Assert.True(File.Exists(kept))
             Assert.Equal({"b.tsk"}, Names(run.Form.listpc))
+            ' With no theme selected the checked ones are deleted all the same.
+            run.SelectTheme(-1)
+            run.Form.listpc.Items(0).Checked = True
+            run.Answer("Yes")
+            run.Form.DeleteCheckedThemesToolStripMenuItem.PerformClick()
+            Assert.False(File.Exists(kept))
+            Assert.Empty(run.Form.listpc.Items)
         End Using
     End Sub
 
