@@ -8,7 +8,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-#Region " Windows Form Designer generated code "
+#Region " Hue tables "
 
 
     ''' <summary>
