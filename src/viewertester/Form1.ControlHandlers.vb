@@ -304,7 +304,7 @@ Partial Public Class Form1
         loadpcthemes(lastfolder)
         Cursor.Current = Cursors.Default
         Cursor.Hide()
-        Me.Label6.Visible = True
+        Me.lbcopyto.Visible = True
         copyto.Visible = True
 
     End Sub
@@ -426,7 +426,7 @@ Partial Public Class Form1
         Application.DoEvents()
     End Sub
 
-    Private Sub Label5_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
+    Private Sub lbdevice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbdevice.Click
         currenttheme = Nothing
 
         lastfolder = fb1.SelectedPath
@@ -462,28 +462,28 @@ Partial Public Class Form1
         paintmenus()
     End Sub
 
-    Private Sub Label5_MouseEnter1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.MouseEnter
-        Label5.ForeColor = Color.LimeGreen
+    Private Sub lbdevice_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbdevice.MouseEnter
+        lbdevice.ForeColor = Color.LimeGreen
     End Sub
 
-    Private Sub Label5_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.MouseLeave
+    Private Sub lbdevice_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbdevice.MouseLeave
         ' LimeGreen stays on while the device list is showing, marking the current source.
         If deviceshowing = False Then
-            Label5.ForeColor = Color.WhiteSmoke
+            lbdevice.ForeColor = Color.WhiteSmoke
         Else
-            Label5.ForeColor = Color.LimeGreen
+            lbdevice.ForeColor = Color.LimeGreen
         End If
     End Sub
 
     Private Sub PictureBox6_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Label5.ForeColor = Color.LimeGreen
+        lbdevice.ForeColor = Color.LimeGreen
     End Sub
 
     Private Sub PictureBox6_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If deviceshowing = False Then
-            Label5.ForeColor = Color.WhiteSmoke
+            lbdevice.ForeColor = Color.WhiteSmoke
         Else
-            Label5.ForeColor = Color.LimeGreen
+            lbdevice.ForeColor = Color.LimeGreen
         End If
     End Sub
 
@@ -495,8 +495,8 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub pnsucess_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If pnsucess.Visible = True Then
+    Private Sub lbsuccess_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If lbsuccess.Visible = True Then
         End If
     End Sub
 
@@ -510,7 +510,7 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' This is the reverse of Label5: lbhome stays green while the folder list is showing.
+    ''' This is the reverse of lbdevice: lbhome stays green while the folder list is showing.
     ''' </summary>
     Private Sub lbhome_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbhome.MouseLeave
         If deviceshowing = True Then
@@ -582,11 +582,11 @@ Partial Public Class Form1
         lblcopysel.ForeColor = Color.WhiteSmoke
     End Sub
 
-    Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbexit.Click
+    Private Sub lbexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbexit.Click
         quit()
     End Sub
 
-    Private Sub Label5_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbexit.MouseEnter
+    Private Sub lbexit_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbexit.MouseEnter
         lbexit.ForeColor = Color.LimeGreen
     End Sub
 
@@ -649,7 +649,7 @@ Partial Public Class Form1
         uncheckall()
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rename.Click
+    Private Sub rename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rename.Click
         rename_set_click()
 
     End Sub
@@ -740,7 +740,7 @@ Partial Public Class Form1
         loaddefault()
         Cursor.Current = Cursors.Default
         Cursor.Hide()
-        Me.Label6.Visible = True
+        Me.lbcopyto.Visible = True
         copyto.Visible = True
     End Sub
 
@@ -776,7 +776,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub btnclosedevinfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnclosedevinfo.Click
         pndevinfo.Visible = False
     End Sub
 

@@ -11,7 +11,7 @@ Partial Class Form1
     Friend WithEvents LoadThemesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DefaultToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents FileToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeviceInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ThemesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -91,7 +91,7 @@ Partial Class Form1
         Me.FileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("File")
         Me.LoadThemesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Load Themes")
         Me.DefaultToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Default")
-        Me.FileToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem("Device Info")
+        Me.DeviceInfoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Device Info")
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Exit")
         Me.ThemesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Themes")
         Me.SetActiveThemeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Set Active Theme")
@@ -104,19 +104,19 @@ Partial Class Form1
         Me.CheckForUpgradeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem("Check for Upgrade")
         Me.AboutToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem("About")
         Me.listpc = New System.Windows.Forms.ListView()
-        Me.Label5 = New System.Windows.Forms.Label()
+        Me.lbdevice = New System.Windows.Forms.Label()
         Me.lbhome = New System.Windows.Forms.Label()
         Me.lblcopysel = New System.Windows.Forms.Label()
         Me.lbexit = New System.Windows.Forms.Label()
         Me.Selectall = New System.Windows.Forms.Button()
         Me.deselect = New System.Windows.Forms.Button()
         Me.deleteselected = New System.Windows.Forms.Button()
-        Me.Label6 = New System.Windows.Forms.Label()
+        Me.lbcopyto = New System.Windows.Forms.Label()
         Me.copyto = New System.Windows.Forms.ComboBox()
         Me.customname = New System.Windows.Forms.TextBox()
         Me.rename = New System.Windows.Forms.Button()
         Me.chset = New System.Windows.Forms.CheckBox()
-        Me.pnsucess = New System.Windows.Forms.Label()
+        Me.lbsuccess = New System.Windows.Forms.Label()
         Me.pbtheme = New System.Windows.Forms.Panel()
         Me.pntop = New System.Windows.Forms.Panel()
         Me.pnbottom = New System.Windows.Forms.Panel()
@@ -163,14 +163,14 @@ Partial Class Form1
         Me.btnclose = New System.Windows.Forms.Button()
         Me.pndevinfo = New System.Windows.Forms.Panel()
         Me.lbinfo = New System.Windows.Forms.Label()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnclosedevinfo = New System.Windows.Forms.Button()
         Me.fb1 = New System.Windows.Forms.FolderBrowserDialog()
         Dim screenshape As New System.Windows.Forms.Panel()
         Dim look As New System.Windows.Forms.Panel()
         '
         'MenuStrip1
         '
-        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.LoadThemesToolStripMenuItem, Me.DefaultToolStripMenuItem, Me.FileToolStripMenuItem1, Me.ExitToolStripMenuItem})
+        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.LoadThemesToolStripMenuItem, Me.DefaultToolStripMenuItem, Me.DeviceInfoToolStripMenuItem, Me.ExitToolStripMenuItem})
         Me.ThemesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SetActiveThemeToolStripMenuItem, Me.CopyThemeToolStripMenuItem, Me.DeleteThemeToolStripMenuItem, Me.DeleteCheckedThemesToolStripMenuItem, Me.DownloadThemesToolStripMenuItem})
         Me.AboutToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MoreProductsToolStripMenuItem, Me.CheckForUpgradeToolStripMenuItem, Me.AboutToolStripMenuItem1})
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.ThemesToolStripMenuItem, Me.AboutToolStripMenuItem})
@@ -189,9 +189,9 @@ Partial Class Form1
         '
         'source labels
         '
-        Me.Label5.Text = "Device"
-        Me.Label5.Location = New System.Drawing.Point(10, 34)
-        Me.Label5.AutoSize = True
+        Me.lbdevice.Text = "Device"
+        Me.lbdevice.Location = New System.Drawing.Point(10, 34)
+        Me.lbdevice.AutoSize = True
         Me.lbhome.Text = "PC Folder"
         Me.lbhome.Location = New System.Drawing.Point(80, 34)
         Me.lbhome.AutoSize = True
@@ -213,9 +213,9 @@ Partial Class Form1
         '
         'copy
         '
-        Me.Label6.Text = "Copy to:"
-        Me.Label6.Location = New System.Drawing.Point(10, 470)
-        Me.Label6.AutoSize = True
+        Me.lbcopyto.Text = "Copy to:"
+        Me.lbcopyto.Location = New System.Drawing.Point(10, 470)
+        Me.lbcopyto.AutoSize = True
         Me.copyto.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.copyto.Location = New System.Drawing.Point(70, 466)
         Me.copyto.Size = New System.Drawing.Size(160, 21)
@@ -226,10 +226,10 @@ Partial Class Form1
         Me.chset.Text = "Set active"
         Me.chset.Location = New System.Drawing.Point(310, 466)
         Me.chset.Size = New System.Drawing.Size(100, 24)
-        Me.pnsucess.ForeColor = System.Drawing.Color.LimeGreen
-        Me.pnsucess.Location = New System.Drawing.Point(10, 530)
-        Me.pnsucess.Size = New System.Drawing.Size(400, 20)
-        Me.pnsucess.Visible = False
+        Me.lbsuccess.ForeColor = System.Drawing.Color.LimeGreen
+        Me.lbsuccess.Location = New System.Drawing.Point(10, 530)
+        Me.lbsuccess.Size = New System.Drawing.Size(400, 20)
+        Me.lbsuccess.Visible = False
         '
         'pbtheme: the preview screen, with its top bar, bottom bar, Start menu and Today items
         '
@@ -320,9 +320,9 @@ Partial Class Form1
         Me.pnabout.Controls.AddRange(New System.Windows.Forms.Control() {Me.rtabout, Me.btnclose})
         Me.lbinfo.Location = New System.Drawing.Point(10, 10)
         Me.lbinfo.Size = New System.Drawing.Size(460, 300)
-        Me.Button2.Text = "Close"
-        Me.Button2.Location = New System.Drawing.Point(395, 320)
-        Me.pndevinfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.lbinfo, Me.Button2})
+        Me.btnclosedevinfo.Text = "Close"
+        Me.btnclosedevinfo.Location = New System.Drawing.Point(395, 320)
+        Me.pndevinfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.lbinfo, Me.btnclosedevinfo})
         For Each box As System.Windows.Forms.Panel In New System.Windows.Forms.Panel() {Me.pnabout, Me.pndevinfo}
             box.BackColor = System.Drawing.Color.WhiteSmoke
             box.ForeColor = System.Drawing.Color.Black
@@ -337,7 +337,7 @@ Partial Class Form1
         Me.BackColor = System.Drawing.Color.FromArgb(48, 48, 48)
         Me.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.ClientSize = New System.Drawing.Size(920, 580)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnabout, Me.pndevinfo, Me.listpc, Me.Label5, Me.lbhome, Me.lblcopysel, Me.lbexit, Me.Selectall, Me.deselect, Me.deleteselected, Me.Label6, Me.copyto, Me.customname, Me.rename, Me.chset, Me.pnsucess, Me.pbtheme, screenshape, look, Me.btndl, Me.llsite, Me.prbar, Me.btncancel, Me.sb, Me.MenuStrip1})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.pnabout, Me.pndevinfo, Me.listpc, Me.lbdevice, Me.lbhome, Me.lblcopysel, Me.lbexit, Me.Selectall, Me.deselect, Me.deleteselected, Me.lbcopyto, Me.copyto, Me.customname, Me.rename, Me.chset, Me.lbsuccess, Me.pbtheme, screenshape, look, Me.btndl, Me.llsite, Me.prbar, Me.btncancel, Me.sb, Me.MenuStrip1})
         Me.MainMenuStrip = Me.MenuStrip1
         Me.Text = "Theme Viewer"
     End Sub

@@ -25,9 +25,9 @@ Partial Public Class Form1
     ''' </summary>
     Private deviceshowing As Boolean
     Friend WithEvents listpc As System.Windows.Forms.ListView
-    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lbdevice As System.Windows.Forms.Label
     Friend WithEvents chset As System.Windows.Forms.CheckBox
-    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents lbcopyto As System.Windows.Forms.Label
     Friend WithEvents lblcopysel As System.Windows.Forms.Label
     Friend WithEvents lbhome As System.Windows.Forms.Label
 
@@ -40,7 +40,7 @@ Partial Public Class Form1
             customname.Text = ""
             customname.Focus()
         Else
-            pnsucess.Visible = False
+            lbsuccess.Visible = False
             Try
                 ' With nothing selected, SelectedItems(0) throws; the Catch then clears the
                 ' preview and disables the theme menu items.
@@ -70,7 +70,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub listpc_MouseUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listpc.MouseUp
-        pnsucess.Visible = False
+        lbsuccess.Visible = False
         Try
             If listpc.SelectedItems(0).Text = currenttheme Then
                 Exit Sub
@@ -131,9 +131,9 @@ Partial Public Class Form1
             End If
         End If
     End Sub
-    Private Sub pnsucess_VisibleChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnsucess.VisibleChanged
+    Private Sub lbsuccess_VisibleChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbsuccess.VisibleChanged
         ' The set-active box is hidden while the success label shows, and always in device view.
-        If pnsucess.Visible Then
+        If lbsuccess.Visible Then
             chset.Visible = False
         Else
             If deviceshowing Then
@@ -173,10 +173,10 @@ Partial Public Class Form1
     Private Sub DeleteThemeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteThemeToolStripMenuItem.Click
         deletethemes()
     End Sub
-    Private Sub Label6_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label6.VisibleChanged
-        If Label6.Visible = False Then
+    Private Sub lbcopyto_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbcopyto.VisibleChanged
+        If lbcopyto.Visible = False Then
             copyto.Visible = False
-            Label5.ForeColor = Color.LimeGreen
+            lbdevice.ForeColor = Color.LimeGreen
             lbhome.ForeColor = Color.WhiteSmoke
             deselect.Visible = True
             Selectall.Visible = True
@@ -184,7 +184,7 @@ Partial Public Class Form1
             Me.Refresh()
         Else
             lbhome.ForeColor = Color.LimeGreen
-            Label5.ForeColor = Color.WhiteSmoke
+            lbdevice.ForeColor = Color.WhiteSmoke
             deselect.Visible = True
             Selectall.Visible = True
             Me.Refresh()
@@ -316,7 +316,7 @@ Partial Public Class Form1
         Cursor.Current = Cursors.Default
         Cursor.Hide()
     End Sub
-    Private Sub FileToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileToolStripMenuItem1.Click
+    Private Sub DeviceInfoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeviceInfoToolStripMenuItem.Click
         ' Retry repeats until a device connects or the user cancels; device info is shown only
         ' after a successful connect.
         If connect() = False Then

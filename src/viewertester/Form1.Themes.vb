@@ -67,7 +67,7 @@ Partial Public Class Form1
         loadingthemes = False
         rename.Text = "Copy"
         CopyThemeToolStripMenuItem.Visible = True
-        Label6.Visible = True
+        lbcopyto.Visible = True
         copyto.Visible = True
         chset.Visible = True
         notheme()
@@ -277,7 +277,7 @@ Partial Public Class Form1
         loadingthemes = False
         rename.Text = "Set"
         CopyThemeToolStripMenuItem.Visible = False
-        Label6.Visible = False
+        lbcopyto.Visible = False
         notheme()
         refreshfolderinfo()
     End Sub
@@ -303,8 +303,8 @@ Partial Public Class Form1
         If chset.Checked Then
             installtheme(target, True)
         Else
-            pnsucess.Text = name & " copied to " & copyto.Text
-            pnsucess.Visible = True
+            lbsuccess.Text = name & " copied to " & copyto.Text
+            lbsuccess.Visible = True
         End If
     End Sub
 
@@ -325,8 +325,8 @@ Partial Public Class Form1
             Application.DoEvents()
         Next
         btncancel.Visible = False
-        pnsucess.Text = prbar.Value & " of " & prbar.Maximum & " themes copied to " & copyto.Text
-        pnsucess.Visible = True
+        lbsuccess.Text = prbar.Value & " of " & prbar.Maximum & " themes copied to " & copyto.Text
+        lbsuccess.Visible = True
     End Sub
 
     Sub renamedevicetheme()
@@ -350,8 +350,8 @@ Partial Public Class Form1
     Sub installtheme(ByVal themepath As String, ByVal copied As Boolean)
         myrapi.SetDeviceRegistryValue("HKEY_CURRENT_USER\Software\Microsoft\Today", "Skin", themepath)
         myrapi.CreateProcess("\Windows\Refresh.exe", "")
-        pnsucess.Text = themepath & If(copied, " copied and set as the active theme", " set as the active theme")
-        pnsucess.Visible = True
+        lbsuccess.Text = themepath & If(copied, " copied and set as the active theme", " set as the active theme")
+        lbsuccess.Visible = True
     End Sub
 
     Sub downloadthemes()

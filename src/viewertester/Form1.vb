@@ -12,9 +12,9 @@ Partial Public Class Form1
     Friend WithEvents rtabout As System.Windows.Forms.RichTextBox
     Friend WithEvents btnclose As System.Windows.Forms.Button
     Friend WithEvents llsite As System.Windows.Forms.LinkLabel
-    Friend WithEvents pnsucess As System.Windows.Forms.Label
+    Friend WithEvents lbsuccess As System.Windows.Forms.Label
     Friend WithEvents pndevinfo As System.Windows.Forms.Panel
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnclosedevinfo As System.Windows.Forms.Button
     Friend WithEvents lbinfo As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents tt As System.Windows.Forms.ToolTip

@@ -34,10 +34,10 @@ Public Class DeviceJobsTests
         Using run As New Harness()
             Dim details As String = Setup(run)
             run.Start()
-            run.Form.FileToolStripMenuItem1.PerformClick()
+            run.Form.DeviceInfoToolStripMenuItem.PerformClick()
             Assert.True(run.Form.pndevinfo.Visible)
             Assert.Equal(details.Trim(), run.Form.lbinfo.Text.Replace(Environment.NewLine, vbLf))
-            run.Form.Button2.PerformClick()
+            run.Form.btnclosedevinfo.PerformClick()
             Assert.False(run.Form.pndevinfo.Visible)
         End Using
     End Sub
@@ -48,7 +48,7 @@ Public Class DeviceJobsTests
             Setup(run)
             run.MakeTheme(run.Themes, "pc.tsk", 0)
             run.Start()
-            run.Click(run.Form.Label5)
+            run.Click(run.Form.lbdevice)
             Assert.Equal(2, run.Form.listpc.Items.Count)
             Assert.Equal("\My Documents\memory.tsk", run.Form.listpc.Items(0).SubItems(1).Text)
             Assert.Equal("\Storage Card\card.tsk", run.Form.listpc.Items(1).SubItems(1).Text)
@@ -73,7 +73,7 @@ Public Class DeviceJobsTests
             run.Form.CopyThemeToolStripMenuItem.PerformClick()
             Assert.True(File.Exists(Path.Combine(run.Device, "Storage Card", "mine.tsk")))
             Assert.False(File.Exists(Path.Combine(run.Device, "registry.txt")))
-            Assert.True(run.Form.pnsucess.Visible)
+            Assert.True(run.Form.lbsuccess.Visible)
             run.Form.chset.Checked = True
             run.Form.customname.Text = "active"
             run.Form.CopyThemeToolStripMenuItem.PerformClick()
@@ -114,7 +114,7 @@ Public Class DeviceJobsTests
             run.SelectTheme(0)
             run.Form.SetActiveThemeToolStripMenuItem.PerformClick()
             Assert.Contains("Today\Skin=\My Documents\pc.tsk", Registry(run))
-            run.Click(run.Form.Label5)
+            run.Click(run.Form.lbdevice)
             run.SelectTheme(2)
             run.Form.SetActiveThemeToolStripMenuItem.PerformClick()
             Assert.Contains("Today\Skin=\Storage Card\card.tsk", Registry(run))
@@ -128,7 +128,7 @@ Public Class DeviceJobsTests
         Using run As New Harness()
             Setup(run)
             run.Start()
-            run.Click(run.Form.Label5)
+            run.Click(run.Form.lbdevice)
             run.SelectTheme(0)
             Assert.Equal("Set", run.Form.rename.Text)
             run.Form.customname.Text = "renamed"
@@ -148,7 +148,7 @@ Public Class DeviceJobsTests
         Using run As New Harness()
             Setup(run)
             run.Start()
-            run.Click(run.Form.Label5)
+            run.Click(run.Form.lbdevice)
             run.SelectTheme(0)
             run.Answer("Yes")
             run.Form.DeleteThemeToolStripMenuItem.PerformClick()
