@@ -19,10 +19,8 @@ Partial Public Class Form1
     ''' to 9 range while reading the colour.
     ''' </summary>
     Function getcolorch1(ByVal first As String, ByVal second As String, ByVal third As String, ByVal fourth As String, ByVal db As Boolean) As System.Drawing.Color
-        Dim rtn As String = ""
         Dim scb As String
         Dim scc As String
-        Dim quick As Integer
         Dim min As Integer
         Dim ctd As Integer
         Dim getlocal As Integer
@@ -37,7 +35,6 @@ Partial Public Class Form1
         pc = "last"
         scb = "evenlatter"
         scc = "latter"
-        quick = 0
         min = 11
         group1 = Nothing
         group2 = Nothing
@@ -105,15 +102,13 @@ Partial Public Class Form1
     ''' no clamp is needed.
     ''' </summary>
     Function getLighterColor(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
         x = CType(x + (255 - x) / 8 * 2, Integer)
         y = CType(y + (255 - y) / 8 * 2, Integer)
         z = CType(z + (255 - z) / 8 * 2, Integer)
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
@@ -121,7 +116,6 @@ Partial Public Class Form1
     ''' any value of 127 or less becomes 0.
     ''' </summary>
     Function getdarkercolor(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
@@ -133,15 +127,13 @@ Partial Public Class Form1
         If x < 0 Then x = 0
         If y < 0 Then y = 0
         If z < 0 Then z = 0
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
     ''' Subtracts a flat 150 per channel, floored at 0. Example: 180 becomes 30.
     ''' </summary>
     Function reallydark(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
@@ -151,8 +143,7 @@ Partial Public Class Form1
         If x < 0 Then x = 0
         If y < 0 Then y = 0
         If z < 0 Then z = 0
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
@@ -160,22 +151,19 @@ Partial Public Class Form1
     ''' 190.
     ''' </summary>
     Function getverylight(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
         x = CType(x + (255 - x) / 3 * 2, Integer)
         y = CType(y + (255 - y) / 3 * 2, Integer)
         z = CType(z + (255 - z) / 3 * 2, Integer)
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
     ''' Subtracts a flat 100 per channel, floored at 0.
     ''' </summary>
     Function getdarkest(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
@@ -185,15 +173,13 @@ Partial Public Class Form1
         If x < 0 Then x = 0
         If y < 0 Then y = 0
         If z < 0 Then z = 0
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
     ''' Adds a flat 65 per channel, capped at 255. Example: 220 becomes 255.
     ''' </summary>
     Function getslLighterColor(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
@@ -204,14 +190,12 @@ Partial Public Class Form1
         If x > 255 Then x = 255
         If y > 255 Then y = 255
         If z > 255 Then z = 255
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
     ''' <summary>
     ''' Subtracts a flat 20 per channel, floored at 0.
     ''' </summary>
     Function getjustdarkercolor(ByVal col As Color) As Color
-        Dim nc As Color
         Dim x As Integer = col.R
         Dim y As Integer = col.G
         Dim z As Integer = col.B
@@ -222,8 +206,7 @@ Partial Public Class Form1
         If x < 0 Then x = 0
         If y < 0 Then y = 0
         If z < 0 Then z = 0
-        nc = Color.FromArgb(x, y, z)
-        Return nc
+        Return Color.FromArgb(x, y, z)
     End Function
 
     ''' <summary>
@@ -265,8 +248,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub btnloadthemes()
         fb1.Description = "Select a directory containing Themes to load"
-        Dim diagres As DialogResult = fb1.ShowDialog()
-        If diagres = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        If fb1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
         showthemes()
 
     End Sub
@@ -368,7 +350,7 @@ Partial Public Class Form1
 
     Private Sub customname_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles customname.KeyPress
         ' Enter is marked handled so the text box does not act on it, and the rename runs instead.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             rename_set_click()
         End If
@@ -627,10 +609,10 @@ Partial Public Class Form1
     ''' Enter renames or installs, and Backspace deletes the selected themes.
     ''' </summary>
     Private Sub listpc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             rename_set_click()
-        ElseIf e.KeyChar = ChrW(8) Then
+        ElseIf e.KeyChar = ControlChars.Back Then
             e.Handled = True
             deletethemes()
         End If
@@ -952,12 +934,12 @@ Partial Public Class Form1
     ''' Enter acts only in folder mode. Backspace deletes in either mode.
     ''' </summary>
     Private Sub listpc_KeyPress2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles listpc.KeyPress
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             If deviceshowing = False Then
                 e.Handled = True
                 rename_set_click()
             End If
-        ElseIf e.KeyChar = ChrW(8) Then
+        ElseIf e.KeyChar = ControlChars.Back Then
             e.Handled = True
             deletethemes()
         End If
