@@ -15,51 +15,51 @@ Partial Public Class Form1
     ''' <summary>
     ''' Finds a four-pair marker in colorstring and returns the colour held in the pairs after it.
     ''' colorstring is read two characters at a time. first to fourth must match four consecutive
-    ''' pairs, in that order. min counts steps: it stays above 10 while searching and ends in the 3
-    ''' to 9 range while reading the colour.
+    ''' pairs, in that order. steps stays above 10 while searching and ends in the 3 to 9 range
+    ''' while reading the colour.
     ''' </summary>
     Function getcolorch1(ByVal first As String, ByVal second As String, ByVal third As String, ByVal fourth As String, ByVal db As Boolean) As System.Drawing.Color
-        Dim scb As String
-        Dim scc As String
-        Dim min As Integer
-        Dim ctd As Integer
-        Dim getlocal As Integer
-        Dim secnum As String
+        Dim thirdlast As String
+        Dim secondlast As String
+        Dim steps As Integer
+        Dim length As Integer
+        Dim position As Integer
+        Dim pair As String
         Dim group1 As String
         Dim group2 As String
         Dim group3 As String
-        Dim pc As String
+        Dim lastpair As String
 
         ' The seeds are not two characters long. So when the keys are two-character pairs, a match
         ' needs three real pairs shifted into the window first.
-        pc = "last"
-        scb = "evenlatter"
-        scc = "latter"
-        min = 11
+        lastpair = "last"
+        thirdlast = "evenlatter"
+        secondlast = "latter"
+        steps = 11
         group1 = Nothing
         group2 = Nothing
         group3 = Nothing
-        ctd = colorstring.Length
-        ' Each pass consumes one pair, at getlocal and getlocal + 1.
-        For getlocal = 0 To ctd - 2 Step 2
+        length = colorstring.Length
+        ' Each pass consumes one pair, at position and position + 1.
+        For position = 0 To length - 2 Step 2
 
-            secnum = CStr(colorstring(getlocal)) + CStr(colorstring(getlocal + 1))
-            ' min is not incremented in this branch. Once it reaches 3 it stays there, and the
+            pair = CStr(colorstring(position)) + CStr(colorstring(position + 1))
+            ' steps is not incremented in this branch. Once it reaches 3 it stays there, and the
             ' next three pairs fill group1, group2 and group3 in turn.
-            If min < 10 And min >= 3 Then
+            If steps < 10 And steps >= 3 Then
                 If group1 = Nothing Then
                 'Possible group 1 start
-                    group1 = secnum
+                    group1 = pair
                     If Len(group1) < 2 Then
                         group1 = "0" & group1
                     End If
                 ElseIf group2 = Nothing Then
-                    group2 = secnum
+                    group2 = pair
                     If Len(group2) < 2 Then
                         group2 = "0" & group2
                     End If
                 ElseIf group3 = Nothing Then
-                    group3 = secnum
+                    group3 = pair
                     If Len(group3) < 2 Then
                         group3 = "0" & group3
                     End If
@@ -68,29 +68,30 @@ Partial Public Class Form1
                     Return HEXCOL2RGB(group1 + group2 + group3)
                 End If
             Else
-                ' At this point scb, scc and pc hold the three pairs before the current one. A
-                ' match therefore means first, second, third and fourth appear back to back.
-                If secnum = fourth And pc = third And scc = second And scb = first Then
+                ' At this point thirdlast, secondlast and lastpair hold the three pairs before the
+                ' current one. A match therefore means first, second, third and fourth appear back
+                ' to back.
+                If pair = fourth And lastpair = third And secondlast = second And thirdlast = first Then
                     ' With db False the colour starts at the pair right after the marker. With db
-                    ' True, min starts one lower, so one extra pair is skipped before reading.
+                    ' True, steps starts one lower, so one extra pair is skipped before reading.
                     If db = True Then
-                        If min > 10 Then
-                            min = 1
+                        If steps > 10 Then
+                            steps = 1
                         End If
                     Else
-                        min = 2
+                        steps = 2
                     End If
                 End If
                 ' The window only shifts while searching. After a match it is frozen, so it cannot
                 ' match a second time.
-                If min >= 10 Then
-                    scb = scc
-                    scc = pc
-                    pc = secnum
+                If steps >= 10 Then
+                    thirdlast = secondlast
+                    secondlast = lastpair
+                    lastpair = pair
                 End If
-                min = min + 1
+                steps = steps + 1
             End If
-        Next getlocal
+        Next position
         ' With no marker, or fewer than three pairs after it, this gives the default Color, which
         ' is Color.Empty.
         Return Nothing
